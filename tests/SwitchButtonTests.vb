@@ -1,4 +1,5 @@
 Imports System.Drawing.Drawing2D
+Imports System.Reflection
 Imports SwitchButton.SwitchButton
 
 Public Class SwitchButtonTests
@@ -48,9 +49,18 @@ Public Class SwitchButtonTests
     End Sub
 
     <Fact>
-    Public Sub SettingSwitchStatusRaisesNothing()
+    Public Sub SettingSwitchStatusMovesTheKnobAndRaisesNothing()
+        ' The placeholder art is all one colour, so a knob red on its left half and blue on its
+        ' right shows where it stops: red under x 46 when on, blue when off.
+        Dim knob As New Bitmap(146, 25)
+        Using g As Graphics = Graphics.FromImage(knob)
+            g.Clear(Color.Blue)
+            g.FillRectangle(Brushes.Red, 0, 0, 73, 25)
+        End Using
+        GetType(SwitchButton.SwitchButton).GetField("coverpic", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(sb, knob)
         sb.SwitchStatus = State.SwitchedOn
         Assert.Equal(State.SwitchedOn, sb.SwitchStatus)
+        Assert.Equal("#ff0000", Pixel(sb, 46, 13))
         Click(sb, MouseButtons.Left)
         Assert.Equal(State.SwitchedOff, sb.SwitchStatus)
         sb.SwitchStatus = State.SwitchedOn

@@ -133,41 +133,47 @@ Imports System.Drawing.Text
     ''' earlier lines.
     ''' </summary>
     Private Sub UserControl1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint 'Tegner kontrollen.
-        Dim ghdc As Graphics = Graphics.FromHwnd(Me.Handle)
+        Using ghdc As Graphics = Graphics.FromHwnd(Me.Handle), _
+            top As New Pen(ColorTranslator.FromHtml("#d3d3d3")), bottom As New Pen(ColorTranslator.FromHtml("#f2f2f2")), _
+            ring As New Pen(ColorTranslator.FromHtml("#7e7e7e")), divider As New Pen(ColorTranslator.FromHtml("#979797")), _
+            face As New SolidBrush(ColorTranslator.FromHtml("#fbfbfb")), _
+            sign As New SolidBrush(ColorTranslator.FromHtml("#4d4d4d")), greysign As New SolidBrush(ColorTranslator.FromHtml("#9c9c9c"))
 
-        ' The top line at y 0 and the bottom line at y 22 sit outside the ring and use the 23
-        ' pixel height fully.
-        ghdc.DrawLine(New Pen(ColorTranslator.FromHtml("#d3d3d3")), 0, 0, 43, 0) ' Top
-        ghdc.DrawLine(New Pen(ColorTranslator.FromHtml("#f2f2f2")), 0, 22, 43, 22) ' Bottom
-        ghdc.DrawRectangle(New Pen(ColorTranslator.FromHtml("#7e7e7e")), 0, 1, 43, 20) ' outer ring.
+            ' The top line at y 0 and the bottom line at y 22 sit outside the ring and use the 23
+            ' pixel height fully.
+            ghdc.DrawLine(top, 0, 0, 43, 0) ' Top
+            ghdc.DrawLine(bottom, 0, 22, 43, 22) ' Bottom
+            ghdc.DrawRectangle(ring, 0, 1, 43, 20) ' outer ring.
 
-        ' The face is flat in rows 2 to 10 and a vertical gradient in rows 11 to 20.
-        ghdc.FillRectangle(New SolidBrush(ColorTranslator.FromHtml("#fbfbfb")), New Rectangle(1, 2, 42, 9))
-        Dim outer1 = New LinearGradientBrush( _
-            New Rectangle(1, 11, 42, 10), _
-            ColorTranslator.FromHtml("#ececec"), _
-            ColorTranslator.FromHtml("#f3f3f3"), _
-            LinearGradientMode.Vertical _
-        )
-        ghdc.FillRectangle(outer1, New Rectangle(1, 11, 42, 10))
-        ghdc.DrawLine(New Pen(ColorTranslator.FromHtml("#979797")), 22, 2, 22, 20) ' divider
-        If minusenable = True And plusenable = True Then
-            ghdc.FillRectangle(New SolidBrush(ColorTranslator.FromHtml("#4d4d4d")), 8, 10, 8, 2) ' Minus-sign.
-            ghdc.FillRectangle(New SolidBrush(ColorTranslator.FromHtml("#4d4d4d")), 11, 7, 2, 8) ' Plus-sign.
-            ghdc.FillRectangle(New SolidBrush(ColorTranslator.FromHtml("#4d4d4d")), 29, 10, 8, 2) ' Minus-sign.
-        ElseIf minusenable = True Then
-            ghdc.FillRectangle(New SolidBrush(ColorTranslator.FromHtml("#9c9c9c")), 8, 10, 8, 2) ' Minus-sign.
-            ghdc.FillRectangle(New SolidBrush(ColorTranslator.FromHtml("#9c9c9c")), 11, 7, 2, 8) ' Plus-sign.
-            ghdc.FillRectangle(New SolidBrush(ColorTranslator.FromHtml("#4d4d4d")), 29, 10, 8, 2) ' Minus-sign.
-        ElseIf plusenable = True Then
-            ghdc.FillRectangle(New SolidBrush(ColorTranslator.FromHtml("#4d4d4d")), 8, 10, 8, 2) ' Minus-sign.
-            ghdc.FillRectangle(New SolidBrush(ColorTranslator.FromHtml("#4d4d4d")), 11, 7, 2, 8) ' Plus-sign.
-            ghdc.FillRectangle(New SolidBrush(ColorTranslator.FromHtml("#9c9c9c")), 29, 10, 8, 2) ' Minus-sign.
-        Else
-            ghdc.FillRectangle(New SolidBrush(ColorTranslator.FromHtml("#9c9c9c")), 8, 10, 8, 2) ' Minus-sign.
-            ghdc.FillRectangle(New SolidBrush(ColorTranslator.FromHtml("#9c9c9c")), 11, 7, 2, 8) ' Plus-sign.
-            ghdc.FillRectangle(New SolidBrush(ColorTranslator.FromHtml("#9c9c9c")), 29, 10, 8, 2) ' Minus-sign.
-        End If
+            ' The face is flat in rows 2 to 10 and a vertical gradient in rows 11 to 20.
+            ghdc.FillRectangle(face, New Rectangle(1, 2, 42, 9))
+            Using outer1 As New LinearGradientBrush( _
+                New Rectangle(1, 11, 42, 10), _
+                ColorTranslator.FromHtml("#ececec"), _
+                ColorTranslator.FromHtml("#f3f3f3"), _
+                LinearGradientMode.Vertical _
+            )
+                ghdc.FillRectangle(outer1, New Rectangle(1, 11, 42, 10))
+            End Using
+            ghdc.DrawLine(divider, 22, 2, 22, 20) ' divider
+            If minusenable = True And plusenable = True Then
+                ghdc.FillRectangle(sign, 8, 10, 8, 2) ' Minus-sign.
+                ghdc.FillRectangle(sign, 11, 7, 2, 8) ' Plus-sign.
+                ghdc.FillRectangle(sign, 29, 10, 8, 2) ' Minus-sign.
+            ElseIf minusenable = True Then
+                ghdc.FillRectangle(greysign, 8, 10, 8, 2) ' Minus-sign.
+                ghdc.FillRectangle(greysign, 11, 7, 2, 8) ' Plus-sign.
+                ghdc.FillRectangle(sign, 29, 10, 8, 2) ' Minus-sign.
+            ElseIf plusenable = True Then
+                ghdc.FillRectangle(sign, 8, 10, 8, 2) ' Minus-sign.
+                ghdc.FillRectangle(sign, 11, 7, 2, 8) ' Plus-sign.
+                ghdc.FillRectangle(greysign, 29, 10, 8, 2) ' Minus-sign.
+            Else
+                ghdc.FillRectangle(greysign, 8, 10, 8, 2) ' Minus-sign.
+                ghdc.FillRectangle(greysign, 11, 7, 2, 8) ' Plus-sign.
+                ghdc.FillRectangle(greysign, 29, 10, 8, 2) ' Minus-sign.
+            End If
+        End Using
     End Sub
 
     ''' <summary>

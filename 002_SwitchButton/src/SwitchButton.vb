@@ -105,10 +105,9 @@ Public Class SwitchButton
             Return Status
         End Get
         Set(ByVal Value As State)
-            ' The animation is picked from the off flag left by the last animation, not from
-            ' Value, and no StatusChanged event is raised here.
+            ' The knob moves towards Value, and no StatusChanged event is raised here.
             Status = Value
-            If off = True Then
+            If Value = State.SwitchedOn Then
                 offtoon()
             Else
                 ontooff()
@@ -157,17 +156,19 @@ Public Class SwitchButton
         gra.SmoothingMode = SmoothingMode.HighSpeed
         ' Several BackColor outlines at -1 and -2 cover the pixels outside the rounded corners
         ' before the gray border is drawn.
-        DrawRoundedRectangle(gra, New Rectangle(-1, -1, Me.Width + 1, Me.Height + 1), 10, New Pen(Me.BackColor))
-        DrawRoundedRectangle(gra, New Rectangle(-1, -1, Me.Width + 1, Me.Height + 1), 10, New Pen(Me.BackColor))
-        DrawRoundedRectangle(gra, New Rectangle(-1, -1, Me.Width + 1, Me.Height + 1), 10, New Pen(Me.BackColor))
-        DrawRoundedRectangle(gra, New Rectangle(-1, -1, Me.Width + 1, Me.Height + 1), 10, New Pen(Me.BackColor))
-        DrawRoundedRectangle(gra, New Rectangle(-2, -2, Me.Width + 4, Me.Height + 4), 10, New Pen(Me.BackColor))
-        DrawRoundedRectangle(gra, New Rectangle(0, 0, Me.Width - 1, Me.Height - 1), 10, New Pen(ColorTranslator.FromHtml("#727272")))
+        Using back As New Pen(Me.BackColor), border As New Pen(ColorTranslator.FromHtml("#727272"))
+            DrawRoundedRectangle(gra, New Rectangle(-1, -1, Me.Width + 1, Me.Height + 1), 10, back)
+            DrawRoundedRectangle(gra, New Rectangle(-1, -1, Me.Width + 1, Me.Height + 1), 10, back)
+            DrawRoundedRectangle(gra, New Rectangle(-1, -1, Me.Width + 1, Me.Height + 1), 10, back)
+            DrawRoundedRectangle(gra, New Rectangle(-1, -1, Me.Width + 1, Me.Height + 1), 10, back)
+            DrawRoundedRectangle(gra, New Rectangle(-2, -2, Me.Width + 4, Me.Height + 4), 10, back)
+            DrawRoundedRectangle(gra, New Rectangle(0, 0, Me.Width - 1, Me.Height - 1), 10, border)
+        End Using
     End Sub
 
     Private Sub DrawSlider(ByVal gra As Graphics, ByVal point As Point)
         gra.SmoothingMode = SmoothingMode.HighSpeed
-        gra.DrawImage(New Bitmap(coverpic), point)
+        gra.DrawImage(coverpic, New Rectangle(point, coverpic.Size))
     End Sub
 
     Private Sub ColourCheckBox_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -199,19 +200,19 @@ Public Class SwitchButton
             If Status = State.SwitchedOn Then
                 ' Everything is drawn into a bitmap first and copied in one step, so the parts do
                 ' not show one at a time.
-                Dim bm As New Bitmap(Me.Width, Me.Height)
-                Dim gr As Graphics = Graphics.FromImage(bm)
-                ' The knob is drawn before the border so the BackColor outlines hide its corners
-                ' outside the rounded edge. Changing this order leaves square corners.
-                DrawSlider(gr, New Point(0, 1))
-                DrawBackground(gr)
-                e.Graphics.DrawImage(bm, 0, 0)
+                Using bm As New Bitmap(Me.Width, Me.Height), gr As Graphics = Graphics.FromImage(bm)
+                    ' The knob is drawn before the border so the BackColor outlines hide its corners
+                    ' outside the rounded edge. Changing this order leaves square corners.
+                    DrawSlider(gr, New Point(0, 1))
+                    DrawBackground(gr)
+                    e.Graphics.DrawImage(bm, 0, 0)
+                End Using
             Else
-                Dim bm As New Bitmap(Me.Width, Me.Height)
-                Dim gr As Graphics = Graphics.FromImage(bm)
-                DrawSlider(gr, New Point(-52, 1))
-                DrawBackground(gr)
-                e.Graphics.DrawImage(bm, 0, 0)
+                Using bm As New Bitmap(Me.Width, Me.Height), gr As Graphics = Graphics.FromImage(bm)
+                    DrawSlider(gr, New Point(-52, 1))
+                    DrawBackground(gr)
+                    e.Graphics.DrawImage(bm, 0, 0)
+                End Using
             End If
 
         Catch ex As Exception
@@ -222,29 +223,30 @@ Public Class SwitchButton
 
     Private Sub ontooff()
         off = True
-        Dim gr As Graphics = Graphics.FromHwnd(Me.Handle)
-        ' 53 frames move the knob one pixel each, from x = 0 (on) to x = -52 (off). They are drawn
-        ' straight to the window on the UI thread with no delay, so drawing speed sets the
-        ' animation speed.
-        For i As Integer = 0 To 52
-            Dim bm As New Bitmap(Me.Width, Me.Height)
-            Dim grp As Graphics = Graphics.FromImage(bm)
-            DrawSlider(grp, New Point(0 - i, 1))
-            DrawBackground(grp)
-            gr.DrawImage(bm, 0, 0)
-        Next
+        Using gr As Graphics = Graphics.FromHwnd(Me.Handle)
+            ' 53 frames move the knob one pixel each, from x = 0 (on) to x = -52 (off). They are drawn
+            ' straight to the window on the UI thread with no delay, so drawing speed sets the
+            ' animation speed.
+            For i As Integer = 0 To 52
+                Using bm As New Bitmap(Me.Width, Me.Height), grp As Graphics = Graphics.FromImage(bm)
+                    DrawSlider(grp, New Point(0 - i, 1))
+                    DrawBackground(grp)
+                    gr.DrawImage(bm, 0, 0)
+                End Using
+            Next
+        End Using
     End Sub
     Private Sub offtoon()
         off = False
-        Dim gr As Graphics = Graphics.FromHwnd(Me.Handle)
-        For i As Integer = 0 To 52
-            Dim bm As New Bitmap(Me.Width, Me.Height)
-            Dim grp As Graphics = Graphics.FromImage(bm)
-
-            DrawSlider(grp, New Point(-52 + i, 1))
-            DrawBackground(grp)
-            gr.DrawImage(bm, 0, 0)
-        Next
+        Using gr As Graphics = Graphics.FromHwnd(Me.Handle)
+            For i As Integer = 0 To 52
+                Using bm As New Bitmap(Me.Width, Me.Height), grp As Graphics = Graphics.FromImage(bm)
+                    DrawSlider(grp, New Point(-52 + i, 1))
+                    DrawBackground(grp)
+                    gr.DrawImage(bm, 0, 0)
+                End Using
+            Next
+        End Using
     End Sub
 
     Private Sub ColourCheckBox_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Resize
