@@ -38,18 +38,18 @@ Public Class SwitchButton
             Try
                 ' coverpics starts as 0 and matches no branch, so the getter returns 0 until Cover
                 ' is set.
-                If coverpics = 1 Then
-                    Return 1
-                ElseIf coverpics = 2 Then
-                    Return 2
-                ElseIf coverpics = 4 Then
-                    Return 4
-                ElseIf coverpics = 3 Then
-                    Return 3
-                ElseIf coverpics = 6 Then
-                    Return 6
-                ElseIf coverpics = 5 Then
-                    Return 5
+                If coverpics = Covers.Blue Then
+                    Return Covers.Blue
+                ElseIf coverpics = Covers.Orange Then
+                    Return Covers.Orange
+                ElseIf coverpics = Covers.Green Then
+                    Return Covers.Green
+                ElseIf coverpics = Covers.Red Then
+                    Return Covers.Red
+                ElseIf coverpics = Covers.Pink Then
+                    Return Covers.Pink
+                ElseIf coverpics = Covers.Lilla Then
+                    Return Covers.Lilla
                 End If
 
             Catch ex As Exception
@@ -59,24 +59,24 @@ Public Class SwitchButton
         End Get
         Set(ByVal value As Covers)
             Try
-                If value = 1 Then
+                If value = Covers.Blue Then
                     coverpic = My.Resources.Slider
-                    coverpics = 1
-                ElseIf value = 2 Then
+                    coverpics = Covers.Blue
+                ElseIf value = Covers.Orange Then
                     coverpic = My.Resources.SliderOrange
-                    coverpics = 2
-                ElseIf value = 4 Then
+                    coverpics = Covers.Orange
+                ElseIf value = Covers.Green Then
                     coverpic = My.Resources.SliderGreen
-                    coverpics = 4
-                ElseIf value = 3 Then
+                    coverpics = Covers.Green
+                ElseIf value = Covers.Red Then
                     coverpic = My.Resources.SliderRed
-                    coverpics = 3
-                ElseIf value = 6 Then
+                    coverpics = Covers.Red
+                ElseIf value = Covers.Pink Then
                     coverpic = My.Resources.SliderPink
-                    coverpics = 6
-                ElseIf value = 5 Then
+                    coverpics = Covers.Pink
+                ElseIf value = Covers.Lilla Then
                     coverpic = My.Resources.SliderLilla
-                    coverpics = 5
+                    coverpics = Covers.Lilla
                 End If
                 ' Me.gr exists only after Load, so setting Cover earlier throws here and the
                 ' drawing is skipped. A value outside 1 to 6 keeps the previous image but still
